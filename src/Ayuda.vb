@@ -1,0 +1,3 @@
+Public Class Ayuda
+
+End Class
