@@ -5,8 +5,9 @@ Imports System.Threading
 
 Public Class ClaseServidorSocket
 
-    ' Un terminal conectado: su socket y los últimos datos que ha enviado
+    ' Un terminal conectado: su dirección, su socket y los últimos datos que ha enviado
     Private Class Terminal
+        Public ID As IPEndPoint
         Public Socket As Socket
         Public Datos As String
     End Class
@@ -65,24 +66,20 @@ Public Class ClaseServidorSocket
                 Exit Sub
             End Try
 
-            Dim IDTerminal As IPEndPoint = t.Socket.RemoteEndPoint
+            t.ID = t.Socket.RemoteEndPoint
             SyncLock terminales
-                terminales(IDTerminal) = t
+                terminales(t.ID) = t
             End SyncLock
-            RaiseEvent NuevaConexion(IDTerminal)
+            RaiseEvent NuevaConexion(t.ID)
 
             Dim hilo As New Thread(AddressOf LeerTerminal)
             hilo.IsBackground = True
-            hilo.Start(IDTerminal)
+            hilo.Start(t)
         Loop
     End Sub
 
-    Private Sub LeerTerminal(ByVal oIDTerminal As Object)
-        Dim IDTerminal As IPEndPoint = oIDTerminal
-        Dim t As Terminal
-        SyncLock terminales
-            t = terminales(IDTerminal)
-        End SyncLock
+    Private Sub LeerTerminal(ByVal oTerminal As Object)
+        Dim t As Terminal = oTerminal
 
         Dim buffer(1023) As Byte
         Dim leidos As Integer
@@ -97,13 +94,13 @@ Public Class ClaseServidorSocket
             SyncLock terminales
                 t.Datos = Encoding.ASCII.GetString(buffer, 0, leidos)
             End SyncLock
-            RaiseEvent DatosRecibidos(IDTerminal)
+            RaiseEvent DatosRecibidos(t.ID)
         Loop
 
         t.Socket.Close()
         SyncLock terminales
-            terminales.Remove(IDTerminal)
+            terminales.Remove(t.ID)
         End SyncLock
-        RaiseEvent ConexionTerminada(IDTerminal)
+        RaiseEvent ConexionTerminada(t.ID)
     End Sub
 End Class
