@@ -46,11 +46,20 @@ Public Class FormSocketServidor
     End Sub
 
     Private Sub socketServidor_ConexionTerminada(ByVal IDTerminal As System.Net.IPEndPoint) Handles socketServidor.ConexionTerminada
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of IPEndPoint)(AddressOf socketServidor_ConexionTerminada), IDTerminal)
+            Exit Sub
+        End If
         btEscuchar.Enabled = True
         txtpuerto.Enabled = True
     End Sub
 
     Private Sub socketServidor_DatosRecibidos(ByVal IDTerminal As System.Net.IPEndPoint) Handles socketServidor.DatosRecibidos
+        ' Los datos llegan en el hilo del terminal: el registro y SendKeys se hacen en el hilo de la ventana, de uno en uno
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of IPEndPoint)(AddressOf socketServidor_DatosRecibidos), IDTerminal)
+            Exit Sub
+        End If
         Dim datos As String
 
         datos = socketServidor.ObtenerDatos(IDTerminal)
@@ -127,7 +136,7 @@ Public Class FormSocketServidor
             Dim myFile As System.IO.StreamReader = New System.IO.StreamReader(fileSE)
             datos = myFile.ReadToEnd()
             myFile.Close()
-            txtpuerto.Text = datos
+            txtpuerto.Text = datos.Trim()
         Else
             txtpuerto.Text = "890"
         End If

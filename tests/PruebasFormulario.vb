@@ -119,12 +119,17 @@ Public Class PruebasFormulario
     Public Sub UnCodigoVaAlRegistroYAlDesconectarseSeHabilitaEscuchar()
         Dim puerto As Integer = PuertoLibre()
         Dim formulario As FormSocketServidor = MostrarFormulario(puerto)
+        ' El registro y los botones se tocan solo desde el hilo de la ventana
+        Dim otroHilo As Boolean = False
+        AddHandler formulario.Controls("Txtlog").TextChanged, Sub() otroHilo = otroHilo Or formulario.InvokeRequired
+        AddHandler formulario.Controls("btEscuchar").EnabledChanged, Sub() otroHilo = otroHilo Or formulario.InvokeRequired
         Dim terminal As New TcpClient("127.0.0.1", puerto)
         terminal.GetStream().Write(Text.Encoding.ASCII.GetBytes("7501234567890"), 0, 13)
         Esperar(Function() formulario.Controls("Txtlog").Text.Contains("127.0.0.1 7501234567890"))
         Assert.False(formulario.Controls("btEscuchar").Enabled)
         terminal.Close()
         Esperar(Function() formulario.Controls("btEscuchar").Enabled AndAlso formulario.Controls("txtpuerto").Enabled)
+        Assert.False(otroHilo)
     End Sub
 
     <Fact>
