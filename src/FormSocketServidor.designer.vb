@@ -33,7 +33,7 @@ Partial Class FormSocketServidor
         Me.btEnviarMensaje = New System.Windows.Forms.Button
         Me.Label2 = New System.Windows.Forms.Label
         Me.btGrabar = New System.Windows.Forms.Button
-        Me.Button1 = New System.Windows.Forms.Button
+        Me.btAyuda = New System.Windows.Forms.Button
         Me.SuspendLayout()
         '
         'Label1
@@ -130,21 +130,21 @@ Partial Class FormSocketServidor
         Me.btGrabar.UseVisualStyleBackColor = True
         Me.btGrabar.Visible = False
         '
-        'Button1
+        'btAyuda
         '
-        Me.Button1.Location = New System.Drawing.Point(407, 7)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(59, 23)
-        Me.Button1.TabIndex = 10
-        Me.Button1.Text = "Ayuda"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btAyuda.Location = New System.Drawing.Point(407, 7)
+        Me.btAyuda.Name = "btAyuda"
+        Me.btAyuda.Size = New System.Drawing.Size(59, 23)
+        Me.btAyuda.TabIndex = 10
+        Me.btAyuda.Text = "Ayuda"
+        Me.btAyuda.UseVisualStyleBackColor = True
         '
         'FormSocketServidor
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(491, 213)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.btAyuda)
         Me.Controls.Add(Me.btGrabar)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.btEnviarMensaje)
@@ -171,5 +171,5 @@ Partial Class FormSocketServidor
     Friend WithEvents btEnviarMensaje As System.Windows.Forms.Button
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents btGrabar As System.Windows.Forms.Button
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btAyuda As System.Windows.Forms.Button
 End Class

@@ -171,7 +171,7 @@ Public Class FormSocketServidor
         End If
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub btAyuda_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btAyuda.Click
         Dim formAyuda As New Ayuda
         formAyuda.Text = "Ayuda"
         formAyuda.ShowDialog()

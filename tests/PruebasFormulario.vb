@@ -135,7 +135,7 @@ Public Class PruebasFormulario
     <Fact>
     Public Sub AyudaAbreUnDialogoSobreElPuerto()
         Dim formulario As FormSocketServidor = MostrarFormulario(PuertoLibre())
-        Dim textos As String = Pulsar(formulario, "Button1")
+        Dim textos As String = Pulsar(formulario, "btAyuda")
         Assert.StartsWith("Ayuda ", textos)
         Assert.Contains("puerto", textos)
     End Sub
