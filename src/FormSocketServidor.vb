@@ -13,11 +13,10 @@ Public Class FormSocketServidor
             txtpuerto.Text = "890"
         End If
         ' Grabamos en disco el puerto utilizado
-        Dim con As String = txtpuerto.Text
-        Dim fileSE As String = CurDir() & "\port.cfg"
-        Dim streamFr As New System.IO.StreamWriter(fileSE)
-        streamFr.WriteLine(con)
-        streamFr.Close()
+        Dim archivoPuerto As String = CurDir() & "\port.cfg"
+        Dim escritor As New System.IO.StreamWriter(archivoPuerto)
+        escritor.WriteLine(txtpuerto.Text)
+        escritor.Close()
 
         If txtpuerto.Text <> "" Then
             Try
@@ -129,13 +128,13 @@ Public Class FormSocketServidor
         Next
 
         Dim datos As String
-        Dim fileSE As String = CurDir() & "\port.cfg"
+        Dim archivoPuerto As String = CurDir() & "\port.cfg"
 
 
-        If System.IO.File.Exists(fileSE) = True Then
-            Dim myFile As System.IO.StreamReader = New System.IO.StreamReader(fileSE)
-            datos = myFile.ReadToEnd()
-            myFile.Close()
+        If System.IO.File.Exists(archivoPuerto) = True Then
+            Dim lector As System.IO.StreamReader = New System.IO.StreamReader(archivoPuerto)
+            datos = lector.ReadToEnd()
+            lector.Close()
             txtpuerto.Text = datos.Trim()
         Else
             txtpuerto.Text = "890"
